@@ -50,6 +50,7 @@ Public Class Form1
 
         flash1.Show()
         flash1.Refresh()
+        Application.DoEvents()
         System.Threading.Thread.Sleep(1500)
         flash1.Close()
 
