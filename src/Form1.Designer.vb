@@ -382,7 +382,7 @@ Partial Class Form1
         '
         'dtpStartDate
         '
-        Me.dtpStartDate.CustomFormat = ""
+        Me.dtpStartDate.CustomFormat = "yyyy/MM/dd HH:mm"
         Me.dtpStartDate.Enabled = False
         Me.dtpStartDate.Font = New System.Drawing.Font("微软雅黑", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.dtpStartDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
@@ -397,6 +397,7 @@ Partial Class Form1
         '
         'dtpEndDate
         '
+        Me.dtpEndDate.CustomFormat = "yyyy/MM/dd HH:mm"
         Me.dtpEndDate.Enabled = False
         Me.dtpEndDate.Font = New System.Drawing.Font("微软雅黑", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.dtpEndDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
