@@ -4,5 +4,5 @@
 set -e
 cd "$(dirname "$0")"
 gcc -shared -fPIC -o stubs/ptyioctl.so stubs/ptyioctl.c -ldl
-dotnet build src -c Release -v q -nologo >/dev/null
+dotnet build src -c Release -v q -nologo
 DISPLAY=${DISPLAY:-:99} MONO_IOMAP=all LD_PRELOAD=$PWD/stubs/ptyioctl.so exec mono src/bin/Release/net48/UARTWRTOOL.exe

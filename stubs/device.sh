@@ -12,5 +12,5 @@ if [ ! -e "$port" ]; then
   socat pty,raw,echo=0,link="$port" pty,raw,echo=0,link="$end" &
   while [ ! -e "$end" ]; do sleep 0.1; done
 fi
-dotnet build device -c Release -v q -nologo >/dev/null
+dotnet build device -c Release -v q -nologo
 exec mono device/bin/Release/net48/Device.exe "$end" "$records"
