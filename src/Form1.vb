@@ -232,26 +232,26 @@ Public Class Form1
                 ' the normal 500 ms.
                 If revErrorStatus = 1 Or revErrorStatus = 2 Then
                     timGetdata.Interval = 10
-                    tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & vbCrLf + vbCrLf
+                    tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & vbCrLf + vbCrLf)
                 ElseIf revErrorStatus = 11 Then
-                    tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & "CHECK ERROR" & vbCrLf + vbCrLf
+                    tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & "CHECK ERROR" & vbCrLf + vbCrLf)
                     ' The error reply is built from the command byte of the rejected frame. The
                     ' 600 ms wait gives the device time to resend before the next request.
                     uartComm.get_send_check_error_buff(rbuffTmp(2), error_break_buff, error_break_len)
                     SerialPort1.Write(error_break_buff, 0, error_break_len)
-                    tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(error_break_buff, error_break_len) & vbCrLf + vbCrLf
+                    tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(error_break_buff, error_break_len) & vbCrLf + vbCrLf)
                     timGetdata.Interval = 600
                 ElseIf revErrorStatus = 12 Then
-                    tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & "PARA ERROR" & vbCrLf + vbCrLf
+                    tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & "PARA ERROR" & vbCrLf + vbCrLf)
                     uartComm.get_send_para_error_buff(rbuffTmp(2), error_break_buff, error_break_len)
                     SerialPort1.Write(error_break_buff, 0, error_break_len)
-                    tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(error_break_buff, error_break_len) & vbCrLf + vbCrLf
+                    tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(error_break_buff, error_break_len) & vbCrLf + vbCrLf)
                     timGetdata.Interval = 600
                 ElseIf revErrorStatus = 100 Then
 
-                    tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & vbCrLf + vbCrLf
+                    tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & vbCrLf + vbCrLf)
                 Else
-                    tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & "ERROR" & vbCrLf + vbCrLf
+                    tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "R: " & HexBytesToString(rbuffTmp, rlenTmp) & "ERROR" & vbCrLf + vbCrLf)
                 End If
             End If
         Catch ex As Exception
@@ -480,7 +480,7 @@ Public Class Form1
                 uartComm.get_send_data_buff(160, tBuff, txLen)
                 SerialPort1.Write(tBuff, 0, txLen)
 
-                tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(tBuff, txLen) & vbCrLf + vbCrLf
+                tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(tBuff, txLen) & vbCrLf + vbCrLf)
                 s_retry_cnt = s_retry_cnt + 1
                 timGetdata.Interval = 500
             Else
@@ -514,7 +514,7 @@ Public Class Form1
                 pgbGetDataSta.Value = envGetNum
                 uartComm.get_send_data_buff(163, tBuff, txLen)
                 SerialPort1.Write(tBuff, 0, txLen)
-                tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(tBuff, txLen) & vbCrLf + vbCrLf
+                tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(tBuff, txLen) & vbCrLf + vbCrLf)
                 s_retry_cnt = s_retry_cnt + 1
                 timGetdata.Interval = 500
             Else
@@ -748,7 +748,7 @@ Public Class Form1
 
         uartComm.set_send_sync_sytem_time_buff(16, tBuff, txLen)
         SerialPort1.Write(tBuff, 0, txLen)
-        tbxlog.Text = tbxlog.Text + Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(tBuff, txLen) & vbCrLf + vbCrLf
+        tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(tBuff, txLen) & vbCrLf + vbCrLf)
 
         TimOutTimer.Enabled = True
         TimOutTimer.Interval = 1000
