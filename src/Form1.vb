@@ -823,9 +823,10 @@ Public Class Form1
             comColumnNum = comColumnNum + 1
         End If
 
-        ' comColumnNum counts the boxes checked now, which must match the last Find for columns to
-        ' line up. The inclusive bound adds the date column: two types give j = 0..2. Excel cells
-        ' are 1-based and row 1 holds the headers, hence i + 2 and j + 1.
+        ' The boxes may have changed since the last Find, so comColumnNum counts the types it put in
+        ' the grid, by their headers. The inclusive bound adds the date column: two types give
+        ' j = 0..2. Excel cells are 1-based and row 1 holds the headers, hence i + 2 and j + 1.
+        comColumnNum = dgv.Columns.Cast(Of DataGridViewColumn)().Count(Function(c) c.HeaderText <> "") - 1
         For i As Integer = 0 To dgv.Rows.Count - 1
             For j As Integer = 0 To comColumnNum
                 xlSheet.Cells(i + 2, j + 1) = dgv(j, i).Value.ToString()
@@ -845,7 +846,7 @@ Public Class Form1
 
         ' Nothing compares equal to "" in VB, so a path never chosen also takes the Else branch.
         If (SaveFilePathString1 <> "") Then
-            ExportExcel(SaveFilePathString1 + "\" + Format(DateTime.Now, "yyyy-MM-dd-hh_mm_ss") & ".xlsx", dgvDataDis)
+            ExportExcel(SaveFilePathString1 + "\" + Format(DateTime.Now, "yyyy-MM-dd-HH_mm_ss") & ".xlsx", dgvDataDis)
 
         Else
             MessageBox.Show("please select a file path!")

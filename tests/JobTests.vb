@@ -90,6 +90,7 @@ Public Class JobTests
             rig.Form.dtpStartDate.Value = New Date(2021, 6, 1)
             rig.Form.dtpEndDate.Value = New Date(2021, 6, 30)
             rig.Form.btnFind.PerformClick()
+            rig.Form.cboxPM10.Checked = True
             rig.Form.FolderBrowserDialog1.SelectedPath = folder
             Answered(Sub() rig.Form.btnOpenBrowse.PerformClick())
             Assert.Equal({"save succeed"}, Answered(Sub() rig.Form.btnSaveFile.PerformClick()))
