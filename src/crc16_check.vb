@@ -79,7 +79,7 @@ Public Class crc16_check
         ' Integer holds the sum for any UInt16 length, since 65535 × 255 is below the Integer
         ' limit.
         Dim Check_sum As Integer = 0
-        Dim i As UInt16 = 0
+        Dim i As Integer = 0
         Dim data_sum As Byte = 0
         For i = 0 To _usDataLen - 1
             Check_sum += _pushMsg(i)

@@ -24,9 +24,9 @@ Public Class dev_data
     ''' Averages the 24 hourly values of day nday; day 2 reads rows 24 to 47. Out-of-range input
     ''' returns 0, the same as a real average of 0.
     ''' </summary>
-    Function day_data_ave(ByVal nday As UInt16, ByVal type As UInt16) As UInt16
-        Dim tmp_sum_ As UInt32 = 0
-        Dim ave_ As UInt16 = 0
+    Function day_data_ave(ByVal nday As UInt16, ByVal type As UInt16) As Integer
+        Dim tmp_sum_ As Integer = 0
+        Dim ave_ As Integer = 0
 
         Dim i As UInt16, nm1, nm2 As UInt16
 
@@ -47,9 +47,9 @@ Public Class dev_data
         Return ave_
     End Function
 
-    Function day_data_max(ByVal nday As UInt16, ByVal type As UInt16) As UInt16
-
-        Dim max_ As UInt16 = 0
+    Function day_data_max(ByVal nday As UInt16, ByVal type As UInt16) As Integer
+        ' Starts at the Short minimum, so a day of negative values gives its real maximum.
+        Dim max_ As Integer = Short.MinValue
         Dim i As UInt16, nm1, nm2 As UInt16
 
         If type > 8 Then Return 0
@@ -65,9 +65,9 @@ Public Class dev_data
         Return max_
     End Function
 
-    Function day_data_min(ByVal nday As UInt16, ByVal type As UInt16) As UInt16
-        ' Starts at the UInt16 maximum so the first hourly value always replaces it.
-        Dim min_ As UInt16 = 65535
+    Function day_data_min(ByVal nday As UInt16, ByVal type As UInt16) As Integer
+        ' Starts at the UInt16 maximum, above any Short, so the first hourly value always replaces it.
+        Dim min_ As Integer = 65535
         Dim i As UInt16, nm1, nm2 As UInt16
 
         If type > 8 Then Return 0
