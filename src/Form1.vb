@@ -823,9 +823,9 @@ Public Class Form1
             comColumnNum = comColumnNum + 1
         End If
 
-        ' The boxes may have changed since the last Find, so comColumnNum counts the types it put in
-        ' the grid, by their headers. The inclusive bound adds the date column: two types give
-        ' j = 0..2. Excel cells are 1-based and row 1 holds the headers, hence i + 2 and j + 1.
+        ' comColumnNum counts the types the last Find put in the grid, by their headers. The
+        ' inclusive bound adds the date column: two types give j = 0..2. Excel cells are 1-based and
+        ' row 1 holds the headers, hence i + 2 and j + 1.
         comColumnNum = dgv.Columns.Cast(Of DataGridViewColumn)().Count(Function(c) c.HeaderText <> "") - 1
         For i As Integer = 0 To dgv.Rows.Count - 1
             For j As Integer = 0 To comColumnNum

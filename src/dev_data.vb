@@ -47,9 +47,9 @@ Public Class dev_data
         Return ave_
     End Function
 
-    Function day_data_max(ByVal nday As UInt16, ByVal type As UInt16) As Integer
-        ' Starts at the Short minimum, so a day of negative values gives its real maximum.
-        Dim max_ As Integer = Short.MinValue
+    Function day_data_max(ByVal nday As UInt16, ByVal type As UInt16) As UInt16
+
+        Dim max_ As UInt16 = 0
         Dim i As UInt16, nm1, nm2 As UInt16
 
         If type > 8 Then Return 0
