@@ -28,8 +28,8 @@ Public Class Form1
     Private envGettingStatus As UInt16 = 0
     Private s_retry_cnt As UInt16 = 0
 
-    Private SaveFilePathString1 As String
-    Private buffffff As Byte() = {&HAA, &H55, &HA2, 25, 21, &H42, 8, 5, 5, 5, 2, &H0, &H0, &H0, 26, &H0, &H0, &H0, 51, &H0, 16, &H0, 32, &H0, 48, &H0, 64, &H0, 80, &HD4}
+    Private SaveFilePathString As String
+    Private sampleRecordFrame As Byte() = {&HAA, &H55, &HA2, 25, 21, &H42, 8, 5, 5, 5, 2, &H0, &H0, &H0, 26, &H0, &H0, &H0, 51, &H0, 16, &H0, 32, &H0, 48, &H0, 64, &H0, 80, &HD4}
 
     Private error_break_buff(10) As Byte
     Private error_break_len As UInt16
@@ -46,19 +46,19 @@ Public Class Form1
 
     End Sub
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim flash1 As New FlashScn
+        Dim flash As New FlashScn
 
-        flash1.Show()
-        flash1.Refresh()
+        flash.Show()
+        flash.Refresh()
         Application.DoEvents()
         System.Threading.Thread.Sleep(1500)
-        flash1.Close()
+        flash.Close()
 
 
-        Dim comArray1() As String = SerialPort.GetPortNames
-        Dim comStr0 As String
-        For Each comStr0 In comArray1
-            cbxUartPort.Items.Add(comStr0)
+        Dim comArray() As String = SerialPort.GetPortNames
+        Dim comStr As String
+        For Each comStr In comArray
+            cbxUartPort.Items.Add(comStr)
         Next
 
 
@@ -88,8 +88,8 @@ Public Class Form1
         TimOutTimer.Enabled = False
     End Sub
 
-    Private Sub serial_port1_init(bound As Integer)
-        SerialPort1.BaudRate = bound
+    Private Sub serial_port1_init(baud As Integer)
+        SerialPort1.BaudRate = baud
         SerialPort1.PortName = cbxUartPort.Text
         SerialPort1.DataBits = 8
         SerialPort1.StopBits = StopBits.One
@@ -180,10 +180,10 @@ Public Class Form1
 
     Private Sub btnUartFlush_Click(sender As System.Object, e As System.EventArgs) Handles btnUartFlush.Click
         cbxUartPort.Items.Clear()
-        Dim comArray1() As String = SerialPort.GetPortNames
-        Dim comStr0 As String
-        For Each comStr0 In comArray1
-            cbxUartPort.Items.Add(comStr0)
+        Dim comArray() As String = SerialPort.GetPortNames
+        Dim comStr As String
+        For Each comStr In comArray
+            cbxUartPort.Items.Add(comStr)
         Next
     End Sub
 
@@ -331,10 +331,10 @@ Public Class Form1
             Exit Sub
         End If
 
-        Dim span0 As TimeSpan
-        span0 = dtpEndDate.Value - dtpStartDate.Value
+        Dim span As TimeSpan
+        span = dtpEndDate.Value - dtpStartDate.Value
         ' Days is truncated, e.g. a span of 30 days 12 hours gives 30 and is accepted.
-        If span0.Days > 30 Or span0.Days < 0 Then
+        If span.Days > 30 Or span.Days < 0 Then
             MessageBox.Show("error!! day > 30")
             Exit Sub
         End If
@@ -345,43 +345,43 @@ Public Class Form1
         For i As Integer = 0 To 9
             dgvDataDis.Columns(i).HeaderCell.Value = ("")
         Next
-        Dim comIndex0 As Byte = 1
+        Dim comIndex As Byte = 1
         dgvDataDis.Columns(0).HeaderCell.Value = ("Date")
         If cboxPM25.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("PM2.5")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("PM2.5")
+            comIndex = comIndex + 1
         End If
         If cboxPM10.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("PM10")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("PM10")
+            comIndex = comIndex + 1
         End If
         If cboxCO2.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("CO2")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("CO2")
+            comIndex = comIndex + 1
         End If
         If cboxTP.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("T")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("T")
+            comIndex = comIndex + 1
         End If
         If cboxRH.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("RH")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("RH")
+            comIndex = comIndex + 1
         End If
         If cboxTVOC.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("TVOC")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("TVOC")
+            comIndex = comIndex + 1
         End If
         If cboxHCHO.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("HCHO")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("HCHO")
+            comIndex = comIndex + 1
         End If
         If cboxO3.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("O3")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("O3")
+            comIndex = comIndex + 1
         End If
         If cboxNO2.Checked = True Then
-            dgvDataDis.Columns(comIndex0).HeaderCell.Value = ("NO2")
-            comIndex0 = comIndex0 + 1
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("NO2")
+            comIndex = comIndex + 1
         End If
 
         Dim timertmp(6) As Byte
@@ -546,13 +546,13 @@ Public Class Form1
     Function rev_data_handler(rbuff() As Byte, rlen As UInt16) As UInt16
         Dim length As UInt16
         Dim receivecrc As Byte
-        Dim calcurcrc As Byte
+        Dim calccrc As Byte
 
         length = rbuff(3)
         If (rbuff(0) = (&HAA) And rbuff(1) = (&H55)) Then
             receivecrc = rbuff(length + 4)
-            calcurcrc = c16Check.MB_CheckSumF(rbuff, length + 4)
-            If (receivecrc <> calcurcrc) Then
+            calccrc = c16Check.MB_CheckSumF(rbuff, length + 4)
+            If (receivecrc <> calccrc) Then
                 Return (11)
             End If
 
@@ -700,32 +700,32 @@ Public Class Form1
     ''' Returns 1 for an unusable stamp and 0 for a usable one. February allows up to 29 regardless
     ''' of the year.
     ''' </summary>
-    Private Function judge_timer_valid(tiemrbuff() As Byte) As Byte
-        If (tiemrbuff(0) > 99) Then
+    Private Function judge_timer_valid(timerbuff() As Byte) As Byte
+        If (timerbuff(0) > 99) Then
             Return 1
         End If
-        If (tiemrbuff(1) = 0 Or tiemrbuff(1) > 12) Then
+        If (timerbuff(1) = 0 Or timerbuff(1) > 12) Then
             Return 1
         End If
-        If (tiemrbuff(2) = 0 Or tiemrbuff(2) > 31) Then
+        If (timerbuff(2) = 0 Or timerbuff(2) > 31) Then
             Return 1
         End If
-        If (tiemrbuff(1) = 4 Or tiemrbuff(1) = 6 Or tiemrbuff(1) = 9 Or tiemrbuff(1) = 11) Then
-            If (tiemrbuff(2) > 30) Then
+        If (timerbuff(1) = 4 Or timerbuff(1) = 6 Or timerbuff(1) = 9 Or timerbuff(1) = 11) Then
+            If (timerbuff(2) > 30) Then
                 Return 1
             End If
-        ElseIf (tiemrbuff(1) = 2) Then
-            If (tiemrbuff(2) > 29) Then
+        ElseIf (timerbuff(1) = 2) Then
+            If (timerbuff(2) > 29) Then
                 Return 1
             End If
         End If
-        If (tiemrbuff(3) >= 24) Then
+        If (timerbuff(3) >= 24) Then
             Return 1
         End If
-        If (tiemrbuff(4) >= 60) Then
+        If (timerbuff(4) >= 60) Then
             Return 1
         End If
-        If (tiemrbuff(5) >= 60) Then
+        If (timerbuff(5) >= 60) Then
             Return 1
         End If
 
@@ -746,7 +746,7 @@ Public Class Form1
         btnSyncSysTime.Enabled = False
         btnGetdata.Enabled = False
 
-        uartComm.set_send_sync_sytem_time_buff(16, tBuff, txLen)
+        uartComm.set_send_sync_system_time_buff(16, tBuff, txLen)
         SerialPort1.Write(tBuff, 0, txLen)
         tbxlog.AppendText(Format(DateTime.Now, "[HH:mm:ss.fff]") & "T: " & HexBytesToString(tBuff, txLen) & vbCrLf + vbCrLf)
 
@@ -845,8 +845,8 @@ Public Class Form1
     Private Sub btnSaveFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveFile.Click
 
         ' Nothing compares equal to "" in VB, so a path never chosen also takes the Else branch.
-        If (SaveFilePathString1 <> "") Then
-            ExportExcel(SaveFilePathString1 + "\" + Format(DateTime.Now, "yyyy-MM-dd-HH_mm_ss") & ".xlsx", dgvDataDis)
+        If (SaveFilePathString <> "") Then
+            ExportExcel(SaveFilePathString + "\" + Format(DateTime.Now, "yyyy-MM-dd-HH_mm_ss") & ".xlsx", dgvDataDis)
 
         Else
             MessageBox.Show("please select a file path!")
@@ -856,8 +856,8 @@ Public Class Form1
     Private Sub btnOpenBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenBrowse.Click
 
         FolderBrowserDialog1.ShowDialog()
-        SaveFilePathString1 = FolderBrowserDialog1.SelectedPath
-        tbxFilePath1.Text = SaveFilePathString1
+        SaveFilePathString = FolderBrowserDialog1.SelectedPath
+        tbxFilePath1.Text = SaveFilePathString
     End Sub
 
 End Class

@@ -51,7 +51,7 @@ Public Class uart_comm
     ''' <summary>
     ''' sendbuff must hold at least 12 bytes; the checksum covers bytes 0..10.
     ''' </summary>
-    Public Sub set_send_sync_sytem_time_buff(CMD As Byte, ByRef sendbuff As Byte(), ByRef sendlen As Byte)
+    Public Sub set_send_sync_system_time_buff(CMD As Byte, ByRef sendbuff As Byte(), ByRef sendlen As Byte)
         Dim crc As Byte
 
         Dim mydate As Date = Format(Date.Now(), "yyyy/MM/dd HH:mm:ss")
