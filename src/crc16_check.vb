@@ -54,18 +54,18 @@ Public Class crc16_check
         Dim ucCRCHi As UInt16 = &HFF
         Dim ucCRCLo As UInt16 = &HFF
         Dim iIndex As UInt16
-        Dim usCRC16 As UInt16 = 0
+        Dim usMsgIndex As UInt16 = 0
 
         If _usDataLen > 256 Then Return 0
 
         Do While (_usDataLen)
             _usDataLen = _usDataLen - 1
             ' The index is a byte XOR a byte, so it always stays within 0 to 255.
-            iIndex = ucCRCLo Xor _pushMsg(usCRC16)
+            iIndex = ucCRCLo Xor _pushMsg(usMsgIndex)
             ucCRCLo = (ucCRCHi Xor auchCRCHi(iIndex))
             ucCRCHi = auchCRCLo(iIndex)
 
-            usCRC16 = usCRC16 + 1
+            usMsgIndex = usMsgIndex + 1
         Loop
         ' Both halves stay at or below &HFF, so the shifted sum fits a UInt16 without overflow.
         Return ((ucCRCHi << 8) + ucCRCLo)

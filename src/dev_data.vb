@@ -28,16 +28,16 @@ Public Class dev_data
         Dim tmp_sum_ As Integer = 0
         Dim ave_ As Integer = 0
 
-        Dim i As UInt16, nm1, nm2 As UInt16
+        Dim i As UInt16, last_row, first_row As UInt16
 
         If type > 8 Then Return 0
         If nday = 0 Or nday > 30 Then Return 0
 
         nday = nday - 1
-        nm1 = nday * 24 + 23
-        nm2 = nday * 24
+        last_row = nday * 24 + 23
+        first_row = nday * 24
 
-        For i = nm2 To nm1
+        For i = first_row To last_row
             tmp_sum_ += envData(i, type)
         Next
 
@@ -50,16 +50,16 @@ Public Class dev_data
     Function day_data_max(ByVal nday As UInt16, ByVal type As UInt16) As UInt16
 
         Dim max_ As UInt16 = 0
-        Dim i As UInt16, nm1, nm2 As UInt16
+        Dim i As UInt16, last_row, first_row As UInt16
 
         If type > 8 Then Return 0
         If nday = 0 Or nday > 30 Then Return 0
 
         nday = nday - 1
-        nm1 = nday * 24 + 23
-        nm2 = nday * 24
+        last_row = nday * 24 + 23
+        first_row = nday * 24
 
-        For i = nm2 To nm1
+        For i = first_row To last_row
             max_ = Math.Max(envData(i, type), max_)
         Next
         Return max_
@@ -68,16 +68,16 @@ Public Class dev_data
     Function day_data_min(ByVal nday As UInt16, ByVal type As UInt16) As Integer
         ' Starts at the UInt16 maximum, above any Short, so the first hourly value always replaces it.
         Dim min_ As Integer = 65535
-        Dim i As UInt16, nm1, nm2 As UInt16
+        Dim i As UInt16, last_row, first_row As UInt16
 
         If type > 8 Then Return 0
         If nday = 0 Or nday > 30 Then Return 0
 
         nday = nday - 1
-        nm1 = nday * 24 + 23
-        nm2 = nday * 24
+        last_row = nday * 24 + 23
+        first_row = nday * 24
 
-        For i = nm2 To nm1
+        For i = first_row To last_row
             min_ = Math.Min(envData(i, type), min_)
         Next
         Return min_
