@@ -401,7 +401,7 @@ Public Class Form1
                 Continue For
             End If
 
-            Dim dtr As New DateTime(CInt(envDataTimer(i, 0)) + 2000, CInt(envDataTimer(i, 1)), CInt(envDataTimer(i, 2)), CInt(envDataTimer(i, 3)), CInt(envDataTimer(i, 4)), CInt(envDataTimer(i, 5)))
+            Dim dtr As New DateTime(envDataTimer(i, 0) + 2000, envDataTimer(i, 1), envDataTimer(i, 2), envDataTimer(i, 3), envDataTimer(i, 4), envDataTimer(i, 5))
             Dim jdata As UInt16 = 0
             Dim findflag As Byte = 0
             If dgvDataDis.Rows.Count > 0 Then
@@ -782,7 +782,6 @@ Public Class Form1
         Dim xlApp As Microsoft.Office.Interop.Excel.Application
         Dim xlBook As Microsoft.Office.Interop.Excel.Workbook
         Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet
-        xlApp = New Microsoft.Office.Interop.Excel.Application
         xlApp = CreateObject("Excel.Application")
         xlBook = xlApp.Workbooks.Add
         xlSheet = xlBook.Worksheets(1)

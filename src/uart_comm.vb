@@ -54,7 +54,7 @@ Public Class uart_comm
     Public Sub set_send_sync_system_time_buff(CMD As Byte, ByRef sendbuff As Byte(), ByRef sendlen As Byte)
         Dim crc As Byte
 
-        Dim mydate As Date = Format(Date.Now(), "yyyy/MM/dd HH:mm:ss")
+        Dim mydate As Date = Date.Now
 
         sendbuff(0) = &HAA
         sendbuff(1) = &H55
