@@ -271,55 +271,55 @@ Public Class Form1
 
         If cboxPM25.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 0).ToString)
+            newcell.Value = envData(num, 0).ToString
             newrow.Cells.Add(newcell)
         End If
 
         If cboxPM10.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 1).ToString)
+            newcell.Value = envData(num, 1).ToString
             newrow.Cells.Add(newcell)
         End If
 
         If cboxCO2.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 2).ToString)
+            newcell.Value = envData(num, 2).ToString
             newrow.Cells.Add(newcell)
         End If
 
         If cboxTP.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 3).ToString("F1"))
+            newcell.Value = envData(num, 3).ToString("F1")
             newrow.Cells.Add(newcell)
         End If
 
         If cboxRH.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 4).ToString("F1"))
+            newcell.Value = envData(num, 4).ToString("F1")
             newrow.Cells.Add(newcell)
         End If
 
         If cboxTVOC.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 5).ToString)
+            newcell.Value = envData(num, 5).ToString
             newrow.Cells.Add(newcell)
         End If
 
         If cboxHCHO.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 6).ToString)
+            newcell.Value = envData(num, 6).ToString
             newrow.Cells.Add(newcell)
         End If
 
         If cboxO3.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 7).ToString)
+            newcell.Value = envData(num, 7).ToString
             newrow.Cells.Add(newcell)
         End If
 
         If cboxNO2.Checked = True Then
             newcell = New DataGridViewTextBoxCell()
-            newcell.Value = (envData(num, 8).ToString)
+            newcell.Value = envData(num, 8).ToString
             newrow.Cells.Add(newcell)
         End If
 
@@ -343,44 +343,44 @@ Public Class Form1
         ' change together or values land under the wrong header.
         dgvDataDis.Rows.Clear()
         For i As Integer = 0 To 9
-            dgvDataDis.Columns(i).HeaderCell.Value = ("")
+            dgvDataDis.Columns(i).HeaderCell.Value = ""
         Next
         Dim comIndex As Byte = 1
-        dgvDataDis.Columns(0).HeaderCell.Value = ("Date")
+        dgvDataDis.Columns(0).HeaderCell.Value = "Date"
         If cboxPM25.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("PM2.5")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "PM2.5"
             comIndex = comIndex + 1
         End If
         If cboxPM10.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("PM10")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "PM10"
             comIndex = comIndex + 1
         End If
         If cboxCO2.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("CO2")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "CO2"
             comIndex = comIndex + 1
         End If
         If cboxTP.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("T")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "T"
             comIndex = comIndex + 1
         End If
         If cboxRH.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("RH")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "RH"
             comIndex = comIndex + 1
         End If
         If cboxTVOC.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("TVOC")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "TVOC"
             comIndex = comIndex + 1
         End If
         If cboxHCHO.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("HCHO")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "HCHO"
             comIndex = comIndex + 1
         End If
         If cboxO3.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("O3")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "O3"
             comIndex = comIndex + 1
         End If
         If cboxNO2.Checked = True Then
-            dgvDataDis.Columns(comIndex).HeaderCell.Value = ("NO2")
+            dgvDataDis.Columns(comIndex).HeaderCell.Value = "NO2"
             comIndex = comIndex + 1
         End If
 
@@ -549,21 +549,21 @@ Public Class Form1
         Dim calccrc As Byte
 
         length = rbuff(3)
-        If (rbuff(0) = (&HAA) And rbuff(1) = (&H55)) Then
+        If (rbuff(0) = &HAA And rbuff(1) = &H55) Then
             receivecrc = rbuff(length + 4)
             calccrc = c16Check.MB_CheckSumF(rbuff, length + 4)
             If (receivecrc <> calccrc) Then
-                Return (11)
+                Return 11
             End If
 
             ' Record layout: bytes 4..9 are year-2000, month, day, hour, minute, second; byte 10
             ' is not read; 11..14 and 15..18 are Singles; 19..28 are five little-endian 16-bit
             ' values. Note the order on the wire differs from the envData column order.
-            If (rbuff(2) = (&HA2) And length = 25) Then
+            If (rbuff(2) = &HA2 And length = 25) Then
                 ' A record carrying the same stamp as the last stored one is dropped without
                 ' advancing envGetNum, so a repeated reply is not stored twice.
                 If (rx_envDataNow(0) = rbuff(4) And rx_envDataNow(1) = rbuff(5) And rx_envDataNow(2) = rbuff(6) And rx_envDataNow(3) = rbuff(7) And rx_envDataNow(4) = rbuff(8) And rx_envDataNow(5) = rbuff(9)) Then
-                    Return (0)
+                    Return 0
                 End If
 
                 ' On a bad field, the earlier fields of this slot are already written and a
@@ -679,13 +679,13 @@ Public Class Form1
                 End If
 
                 Return 1
-            ElseIf (rbuff(2) = (&HA2) And length = 1) Then
-                If (rbuff(4) = (5)) Then
+            ElseIf (rbuff(2) = &HA2 And length = 1) Then
+                If (rbuff(4) = 5) Then
 
                     envGettingStatus = 2
                     Return 2
                 End If
-            ElseIf (rbuff(2) = (&H11) And length = 1) Then
+            ElseIf (rbuff(2) = &H11 And length = 1) Then
                 If (rbuff(4) = 0) Then
                     set_sync_time_break_status(1)
                     Return 100
