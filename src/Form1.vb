@@ -793,39 +793,10 @@ Public Class Form1
             xlSheet.Cells(1, i + 1).HorizontalAlignment = 3
         Next
         xlSheet.Columns("A:A").ColumnWidth = 24
-        Dim comColumnNum As Integer = 0
-        If cboxPM25.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxPM10.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxCO2.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxTP.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxRH.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxTVOC.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxHCHO.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxO3.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-        If cboxNO2.Checked = True Then
-            comColumnNum = comColumnNum + 1
-        End If
-
         ' comColumnNum counts the types the last Find put in the grid, by their headers. The
         ' inclusive bound adds the date column: two types give j = 0..2. Excel cells are 1-based and
         ' row 1 holds the headers, hence i + 2 and j + 1.
-        comColumnNum = dgv.Columns.Cast(Of DataGridViewColumn)().Count(Function(c) c.HeaderText <> "") - 1
+        Dim comColumnNum As Integer = dgv.Columns.Cast(Of DataGridViewColumn)().Count(Function(c) c.HeaderText <> "") - 1
         For i As Integer = 0 To dgv.Rows.Count - 1
             For j As Integer = 0 To comColumnNum
                 xlSheet.Cells(i + 2, j + 1) = dgv(j, i).Value.ToString()
